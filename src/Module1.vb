@@ -3,6 +3,10 @@ Option Explicit On
 Imports Microsoft.Win32
 
 Module Module1
+    Sub Main()
+        Application.Run(New frmServerSave)
+    End Sub
+
     Declare Auto Function GetPrivateProfileString Lib "kernel32" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As UInt32, ByVal lpFileName As String) As UInt32
 
     ''' <summary>
