@@ -38,7 +38,7 @@ Public Class frmServerSaveTests
         End Using
     End Sub
 
-    ' Runs the form the way start does, answering each message box and noting its caption; returns
+    ' Runs the form as Sub Main does (or through start itself), answering each message box and noting its caption; returns
     ' the status line the form leaves.
     Private Function Run(ByVal answer As DialogResult, Optional ByVal start As Action = Nothing) As String
         Dim form As New frmServerSave
