@@ -76,6 +76,7 @@ Public Class frmServerSave
         Dim objFtp As clsFTP
         If CompressedMdb.Compressed_MdbFile(Me.txtFileName.Text) = True Then
             Me.Close()
+            Exit Sub
         End If
         ' From here the bar counts FTP stages from 1 to 10.
         pbar.Minimum = 1

@@ -122,7 +122,8 @@ Public Class frmServerSaveTests
     Public Sub NoDatabaseSendsNothing()
         Directory.Delete("C:\SARA2004", True)
         Settings(1, FtpMobileID)
-        Assert.NotEqual("", Run(DialogResult.OK))
+        ' The form closes before any FTP step, so no error reaches the status line.
+        Assert.Equal("", Run(DialogResult.OK))
         Assert.Empty(Directory.GetFiles("ftproot", "*", SearchOption.AllDirectories))
     End Sub
 End Class
