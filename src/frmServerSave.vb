@@ -118,22 +118,24 @@ Public Class frmServerSave
                     lblStatus.Update()
                     pbar.Visible = False
                     MyBase.Close()
+                    Exit Sub
                 End If
 
                 ' The service finds the archive by mobile ID and file name, so FN must match the
                 ' name of the file uploaded above.
                 Dim myWebRequest As HttpWebRequest = CType(WebRequest.Create("http://www.service.example/sara/SaraFtpUploaded.asmx/Decompress?UI=" & Me.txtMobileID.Text & "&FN=" & Me.lblLzhName.Text & ""), HttpWebRequest)
 
-                Dim myWebResponse As HttpWebResponse = CType(myWebRequest.GetResponse(), HttpWebResponse)
-                Dim responseEncode As Encoding = System.Text.Encoding.GetEncoding("euc-jp")
-                Dim recvStream As Stream = myWebResponse.GetResponseStream()
-                Dim streamReader As StreamReader = New StreamReader(recvStream, responseEncode)
-                Dim html As String = streamReader.ReadToEnd()
+                Using myWebResponse As HttpWebResponse = CType(myWebRequest.GetResponse(), HttpWebResponse)
+                    Dim responseEncode As Encoding = System.Text.Encoding.GetEncoding("euc-jp")
+                    Dim recvStream As Stream = myWebResponse.GetResponseStream()
+                    Dim streamReader As StreamReader = New StreamReader(recvStream, responseEncode)
+                    Dim html As String = streamReader.ReadToEnd()
 
 
-                MessageBox.Show("終了しました。", "Webへ保存", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show("終了しました。", "Webへ保存", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-                streamReader.Close()
+                    streamReader.Close()
+                End Using
                 Cursor.Current = Cursors.Default
                 pbar.Visible = False
                 MyBase.Close()
