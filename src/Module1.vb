@@ -15,14 +15,15 @@ Module Module1
     ''' </summary>
     Public Function CheckRegistFTP(ByVal ValueName As String) As Object
         Try
-            Dim CurrentKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Rhizome\Sara\DRO", False)
-            Select Case ValueName
-                Case "WebSaveFG"
-                    CheckRegistFTP = CInt(CurrentKey.GetValue(ValueName))
-                Case Else
+            Using CurrentKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Rhizome\Sara\DRO", False)
+                Select Case ValueName
+                    Case "WebSaveFG"
+                        CheckRegistFTP = CInt(CurrentKey.GetValue(ValueName))
+                    Case Else
 
-                    CheckRegistFTP = CStr(CurrentKey.GetValue(ValueName))
-            End Select
+                        CheckRegistFTP = CStr(CurrentKey.GetValue(ValueName))
+                End Select
+            End Using
         Catch ex As Exception
 
         End Try
