@@ -8,7 +8,7 @@ Imports System.Text
 ''' </summary>
 Public Class clsFTP
     ''' <summary>True from a successful login until CloseConnection.</summary>
-    Public flag_bool As Boolean
+    Public Connected As Boolean
 
     Private ReadOnly strServer As String
     Private ReadOnly strRemotePath As String
@@ -43,7 +43,7 @@ Public Class clsFTP
         If intCode <> 230 Then
             Throw New IOException(strReply)
         End If
-        flag_bool = True
+        Connected = True
         Return ChangeDirectory(strRemotePath)
     End Function
 
@@ -84,7 +84,7 @@ Public Class clsFTP
     Public Sub CloseConnection()
         SendCommand("QUIT")
         objControl.Close()
-        flag_bool = False
+        Connected = False
     End Sub
 
     Private Function SendCommand(ByVal strCommand As String) As Integer

@@ -147,7 +147,7 @@ Public Class frmServerSave
             lblStatus.Update()
             MyBase.Close()
         Finally
-            If objFtp.flag_bool = True Then
+            If objFtp.Connected = True Then
                 objFtp.CloseConnection()
                 Cursor.Current = Cursors.Default
                 MyBase.Close()
