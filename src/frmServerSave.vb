@@ -123,7 +123,7 @@ Public Class frmServerSave
 
                 ' The service finds the archive by mobile ID and file name, so FN must match the
                 ' name of the file uploaded above.
-                Dim myWebRequest As HttpWebRequest = CType(WebRequest.Create("http://www.service.example/sara/SaraFtpUploaded.asmx/Decompress?UI=" & Me.txtMobileID.Text & "&FN=" & Me.lblLzhName.Text & ""), HttpWebRequest)
+                Dim myWebRequest As HttpWebRequest = CType(WebRequest.Create("http://www.service.example/sara/SaraFtpUploaded.asmx/Decompress?UI=" & Me.txtMobileID.Text & "&FN=" & Me.lblLzhName.Text), HttpWebRequest)
 
                 Using myWebResponse As HttpWebResponse = CType(myWebRequest.GetResponse(), HttpWebResponse)
                     Dim responseEncode As Encoding = System.Text.Encoding.GetEncoding("euc-jp")
